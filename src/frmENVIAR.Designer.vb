@@ -1,0 +1,290 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class frmENVIAR
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frmENVIAR))
+        Me.Label1 = New System.Windows.Forms.Label
+        Me.PictureBox1 = New System.Windows.Forms.PictureBox
+        Me.btnFECHAR = New Galnelia.ControlsNet.secBOTAO
+        Me.SecPANEL1 = New Galnelia.ControlsNet.secPANEL
+        Me.lnkEMPRESA = New System.Windows.Forms.LinkLabel
+        Me.lnkFUNCIONARIOS = New System.Windows.Forms.LinkLabel
+        Me.lnkDATA_HORA = New System.Windows.Forms.LinkLabel
+        Me.pnlCOMUNICANDO = New Galnelia.ControlsNet.secPANEL
+        Me.btnCANCELAR_COMU = New Galnelia.ControlsNet.secBOTAO
+        Me.prbCOMUNICANDO = New System.Windows.Forms.ProgressBar
+        Me.Label37 = New System.Windows.Forms.Label
+        Me.pnlSELECIONAR_COMUNICACAO = New Galnelia.ControlsNet.secPANEL
+        Me.cboDRIVE = New Galnelia.ControlsNet.secCOMBOBOX
+        Me.lblDispositivoUsb = New System.Windows.Forms.Label
+        Me.btnTIPOFECHAR = New Galnelia.ControlsNet.secBOTAO
+        Me.btnOK = New Galnelia.ControlsNet.secBOTAO
+        Me.cboTIPOCOMUNICACAO = New Galnelia.ControlsNet.secCOMBOBOX
+        Me.Label2 = New System.Windows.Forms.Label
+        CType(Me.PictureBox1, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.SecPANEL1.SuspendLayout()
+        Me.pnlCOMUNICANDO.SuspendLayout()
+        Me.pnlSELECIONAR_COMUNICACAO.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'Label1
+        '
+        Me.Label1.AutoSize = True
+        Me.Label1.Font = New System.Drawing.Font("Verdana", 11.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label1.Location = New System.Drawing.Point(50, 26)
+        Me.Label1.Name = "Label1"
+        Me.Label1.Size = New System.Drawing.Size(113, 18)
+        Me.Label1.TabIndex = 0
+        Me.Label1.Text = "Enviar dados"
+        '
+        'PictureBox1
+        '
+        Me.PictureBox1.BackColor = System.Drawing.Color.Transparent
+        Me.PictureBox1.Image = Global.RepIDX.My.Resources.Resources.iEQUIPS
+        Me.PictureBox1.Location = New System.Drawing.Point(12, 12)
+        Me.PictureBox1.Name = "PictureBox1"
+        Me.PictureBox1.Size = New System.Drawing.Size(32, 32)
+        Me.PictureBox1.SizeMode = System.Windows.Forms.PictureBoxSizeMode.AutoSize
+        Me.PictureBox1.TabIndex = 4
+        Me.PictureBox1.TabStop = False
+        '
+        'btnFECHAR
+        '
+        Me.btnFECHAR.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.btnFECHAR.Location = New System.Drawing.Point(293, 198)
+        Me.btnFECHAR.Name = "btnFECHAR"
+        Me.btnFECHAR.Size = New System.Drawing.Size(75, 20)
+        Me.btnFECHAR.TabIndex = 2
+        Me.btnFECHAR.Text = "Fechar"
+        Me.btnFECHAR.UseVisualStyleBackColor = True
+        '
+        'SecPANEL1
+        '
+        Me.SecPANEL1.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
+                    Or System.Windows.Forms.AnchorStyles.Left) _
+                    Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.SecPANEL1.BackColor = System.Drawing.Color.White
+        Me.SecPANEL1.Controls.Add(Me.lnkEMPRESA)
+        Me.SecPANEL1.Controls.Add(Me.lnkFUNCIONARIOS)
+        Me.SecPANEL1.Controls.Add(Me.lnkDATA_HORA)
+        Me.SecPANEL1.Location = New System.Drawing.Point(12, 55)
+        Me.SecPANEL1.Name = "SecPANEL1"
+        Me.SecPANEL1.Size = New System.Drawing.Size(356, 137)
+        Me.SecPANEL1.TabIndex = 1
+        '
+        'lnkEMPRESA
+        '
+        Me.lnkEMPRESA.AutoSize = True
+        Me.lnkEMPRESA.Location = New System.Drawing.Point(18, 94)
+        Me.lnkEMPRESA.Name = "lnkEMPRESA"
+        Me.lnkEMPRESA.Size = New System.Drawing.Size(97, 13)
+        Me.lnkEMPRESA.TabIndex = 2
+        Me.lnkEMPRESA.TabStop = True
+        Me.lnkEMPRESA.Text = "Enviar Empresa"
+        '
+        'lnkFUNCIONARIOS
+        '
+        Me.lnkFUNCIONARIOS.AutoSize = True
+        Me.lnkFUNCIONARIOS.Location = New System.Drawing.Point(18, 60)
+        Me.lnkFUNCIONARIOS.Name = "lnkFUNCIONARIOS"
+        Me.lnkFUNCIONARIOS.Size = New System.Drawing.Size(118, 13)
+        Me.lnkFUNCIONARIOS.TabIndex = 1
+        Me.lnkFUNCIONARIOS.TabStop = True
+        Me.lnkFUNCIONARIOS.Text = "Enviar Funcionários"
+        '
+        'lnkDATA_HORA
+        '
+        Me.lnkDATA_HORA.AutoSize = True
+        Me.lnkDATA_HORA.Location = New System.Drawing.Point(18, 25)
+        Me.lnkDATA_HORA.Name = "lnkDATA_HORA"
+        Me.lnkDATA_HORA.Size = New System.Drawing.Size(116, 13)
+        Me.lnkDATA_HORA.TabIndex = 0
+        Me.lnkDATA_HORA.TabStop = True
+        Me.lnkDATA_HORA.Text = "Enviar Data e Hora"
+        '
+        'pnlCOMUNICANDO
+        '
+        Me.pnlCOMUNICANDO.Controls.Add(Me.btnCANCELAR_COMU)
+        Me.pnlCOMUNICANDO.Controls.Add(Me.prbCOMUNICANDO)
+        Me.pnlCOMUNICANDO.Controls.Add(Me.Label37)
+        Me.pnlCOMUNICANDO.Location = New System.Drawing.Point(210, 26)
+        Me.pnlCOMUNICANDO.Name = "pnlCOMUNICANDO"
+        Me.pnlCOMUNICANDO.Size = New System.Drawing.Size(290, 124)
+        Me.pnlCOMUNICANDO.TabIndex = 3
+        Me.pnlCOMUNICANDO.Visible = False
+        '
+        'btnCANCELAR_COMU
+        '
+        Me.btnCANCELAR_COMU.Enabled = False
+        Me.btnCANCELAR_COMU.Font = New System.Drawing.Font("Verdana", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.btnCANCELAR_COMU.Location = New System.Drawing.Point(103, 90)
+        Me.btnCANCELAR_COMU.Name = "btnCANCELAR_COMU"
+        Me.btnCANCELAR_COMU.Size = New System.Drawing.Size(84, 20)
+        Me.btnCANCELAR_COMU.TabIndex = 2
+        Me.btnCANCELAR_COMU.Text = "Cancelar"
+        Me.btnCANCELAR_COMU.UseVisualStyleBackColor = True
+        '
+        'prbCOMUNICANDO
+        '
+        Me.prbCOMUNICANDO.Location = New System.Drawing.Point(21, 56)
+        Me.prbCOMUNICANDO.MarqueeAnimationSpeed = 40
+        Me.prbCOMUNICANDO.Name = "prbCOMUNICANDO"
+        Me.prbCOMUNICANDO.Size = New System.Drawing.Size(246, 21)
+        Me.prbCOMUNICANDO.Style = System.Windows.Forms.ProgressBarStyle.Marquee
+        Me.prbCOMUNICANDO.TabIndex = 1
+        '
+        'Label37
+        '
+        Me.Label37.Font = New System.Drawing.Font("Verdana", 12.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label37.Location = New System.Drawing.Point(3, 16)
+        Me.Label37.Name = "Label37"
+        Me.Label37.Size = New System.Drawing.Size(284, 29)
+        Me.Label37.TabIndex = 0
+        Me.Label37.Text = "Comunicando"
+        Me.Label37.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        '
+        'pnlSELECIONAR_COMUNICACAO
+        '
+        Me.pnlSELECIONAR_COMUNICACAO.Controls.Add(Me.cboTIPOCOMUNICACAO)
+        Me.pnlSELECIONAR_COMUNICACAO.Controls.Add(Me.Label2)
+        Me.pnlSELECIONAR_COMUNICACAO.Controls.Add(Me.cboDRIVE)
+        Me.pnlSELECIONAR_COMUNICACAO.Controls.Add(Me.lblDispositivoUsb)
+        Me.pnlSELECIONAR_COMUNICACAO.Controls.Add(Me.btnTIPOFECHAR)
+        Me.pnlSELECIONAR_COMUNICACAO.Controls.Add(Me.btnOK)
+        Me.pnlSELECIONAR_COMUNICACAO.Location = New System.Drawing.Point(70, 12)
+        Me.pnlSELECIONAR_COMUNICACAO.Name = "pnlSELECIONAR_COMUNICACAO"
+        Me.pnlSELECIONAR_COMUNICACAO.Size = New System.Drawing.Size(327, 107)
+        Me.pnlSELECIONAR_COMUNICACAO.TabIndex = 78
+        Me.pnlSELECIONAR_COMUNICACAO.Visible = False
+        '
+        'cboDRIVE
+        '
+        Me.cboDRIVE.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cboDRIVE.Enabled = False
+        Me.cboDRIVE.ForeColor = System.Drawing.Color.FromArgb(CType(CType(83, Byte), Integer), CType(CType(85, Byte), Integer), CType(CType(100, Byte), Integer))
+        Me.cboDRIVE.FormattingEnabled = True
+        Me.cboDRIVE.Location = New System.Drawing.Point(140, 45)
+        Me.cboDRIVE.Name = "cboDRIVE"
+        Me.cboDRIVE.Size = New System.Drawing.Size(173, 21)
+        Me.cboDRIVE.TabIndex = 5
+        '
+        'lblDispositivoUsb
+        '
+        Me.lblDispositivoUsb.AutoSize = True
+        Me.lblDispositivoUsb.Enabled = False
+        Me.lblDispositivoUsb.Location = New System.Drawing.Point(7, 53)
+        Me.lblDispositivoUsb.Name = "lblDispositivoUsb"
+        Me.lblDispositivoUsb.Size = New System.Drawing.Size(69, 13)
+        Me.lblDispositivoUsb.TabIndex = 46
+        Me.lblDispositivoUsb.Text = "Dispositivo"
+        '
+        'btnTIPOFECHAR
+        '
+        Me.btnTIPOFECHAR.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+        Me.btnTIPOFECHAR.Font = New System.Drawing.Font("Verdana", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.btnTIPOFECHAR.Location = New System.Drawing.Point(229, 74)
+        Me.btnTIPOFECHAR.Name = "btnTIPOFECHAR"
+        Me.btnTIPOFECHAR.Size = New System.Drawing.Size(84, 20)
+        Me.btnTIPOFECHAR.TabIndex = 7
+        Me.btnTIPOFECHAR.Text = "Fechar"
+        Me.btnTIPOFECHAR.UseVisualStyleBackColor = True
+        '
+        'btnOK
+        '
+        Me.btnOK.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+        Me.btnOK.Font = New System.Drawing.Font("Verdana", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.btnOK.Location = New System.Drawing.Point(139, 74)
+        Me.btnOK.Name = "btnOK"
+        Me.btnOK.Size = New System.Drawing.Size(84, 20)
+        Me.btnOK.TabIndex = 6
+        Me.btnOK.Text = "OK"
+        Me.btnOK.UseVisualStyleBackColor = True
+        '
+        'cboTIPOCOMUNICACAO
+        '
+        Me.cboTIPOCOMUNICACAO.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cboTIPOCOMUNICACAO.ForeColor = System.Drawing.Color.FromArgb(CType(CType(83, Byte), Integer), CType(CType(85, Byte), Integer), CType(CType(100, Byte), Integer))
+        Me.cboTIPOCOMUNICACAO.FormattingEnabled = True
+        Me.cboTIPOCOMUNICACAO.Location = New System.Drawing.Point(140, 17)
+        Me.cboTIPOCOMUNICACAO.Name = "cboTIPOCOMUNICACAO"
+        Me.cboTIPOCOMUNICACAO.Size = New System.Drawing.Size(173, 21)
+        Me.cboTIPOCOMUNICACAO.TabIndex = 4
+        '
+        'Label2
+        '
+        Me.Label2.AutoSize = True
+        Me.Label2.Location = New System.Drawing.Point(7, 25)
+        Me.Label2.Name = "Label2"
+        Me.Label2.Size = New System.Drawing.Size(127, 13)
+        Me.Label2.TabIndex = 48
+        Me.Label2.Text = "Tipo de comunicação"
+        '
+        'frmENVIAR
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(7.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.BackColor = System.Drawing.Color.FromArgb(CType(CType(235, Byte), Integer), CType(CType(240, Byte), Integer), CType(CType(246, Byte), Integer))
+        Me.ClientSize = New System.Drawing.Size(380, 230)
+        Me.Controls.Add(Me.pnlSELECIONAR_COMUNICACAO)
+        Me.Controls.Add(Me.pnlCOMUNICANDO)
+        Me.Controls.Add(Me.SecPANEL1)
+        Me.Controls.Add(Me.btnFECHAR)
+        Me.Controls.Add(Me.Label1)
+        Me.Controls.Add(Me.PictureBox1)
+        Me.Font = New System.Drawing.Font("Verdana", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.ForeColor = System.Drawing.Color.FromArgb(CType(CType(83, Byte), Integer), CType(CType(85, Byte), Integer), CType(CType(100, Byte), Integer))
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
+        Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
+        Me.MaximizeBox = False
+        Me.Name = "frmENVIAR"
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
+        Me.Text = "Enviar dados"
+        CType(Me.PictureBox1, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.SecPANEL1.ResumeLayout(False)
+        Me.SecPANEL1.PerformLayout()
+        Me.pnlCOMUNICANDO.ResumeLayout(False)
+        Me.pnlSELECIONAR_COMUNICACAO.ResumeLayout(False)
+        Me.pnlSELECIONAR_COMUNICACAO.PerformLayout()
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+
+    End Sub
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents PictureBox1 As System.Windows.Forms.PictureBox
+    Friend WithEvents btnFECHAR As Galnelia.ControlsNet.secBOTAO
+    Friend WithEvents SecPANEL1 As Galnelia.ControlsNet.secPANEL
+    Friend WithEvents lnkDATA_HORA As System.Windows.Forms.LinkLabel
+    Friend WithEvents lnkEMPRESA As System.Windows.Forms.LinkLabel
+    Friend WithEvents lnkFUNCIONARIOS As System.Windows.Forms.LinkLabel
+    Friend WithEvents pnlCOMUNICANDO As Galnelia.ControlsNet.secPANEL
+    Friend WithEvents btnCANCELAR_COMU As Galnelia.ControlsNet.secBOTAO
+    Friend WithEvents prbCOMUNICANDO As System.Windows.Forms.ProgressBar
+    Friend WithEvents Label37 As System.Windows.Forms.Label
+    Friend WithEvents pnlSELECIONAR_COMUNICACAO As Galnelia.ControlsNet.secPANEL
+    Friend WithEvents cboTIPOCOMUNICACAO As Galnelia.ControlsNet.secCOMBOBOX
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents cboDRIVE As Galnelia.ControlsNet.secCOMBOBOX
+    Friend WithEvents lblDispositivoUsb As System.Windows.Forms.Label
+    Friend WithEvents btnTIPOFECHAR As Galnelia.ControlsNet.secBOTAO
+    Friend WithEvents btnOK As Galnelia.ControlsNet.secBOTAO
+End Class
