@@ -25,21 +25,21 @@ Partial Class frmENVIAR
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frmENVIAR))
         Me.Label1 = New System.Windows.Forms.Label
         Me.PictureBox1 = New System.Windows.Forms.PictureBox
-        Me.btnFECHAR = New Galnelia.ControlsNet.secBOTAO
-        Me.SecPANEL1 = New Galnelia.ControlsNet.secPANEL
+        Me.btnFECHAR = New Secullum.ControlsNet.secBOTAO
+        Me.SecPANEL1 = New Secullum.ControlsNet.secPANEL
         Me.lnkEMPRESA = New System.Windows.Forms.LinkLabel
         Me.lnkFUNCIONARIOS = New System.Windows.Forms.LinkLabel
         Me.lnkDATA_HORA = New System.Windows.Forms.LinkLabel
-        Me.pnlCOMUNICANDO = New Galnelia.ControlsNet.secPANEL
-        Me.btnCANCELAR_COMU = New Galnelia.ControlsNet.secBOTAO
+        Me.pnlCOMUNICANDO = New Secullum.ControlsNet.secPANEL
+        Me.btnCANCELAR_COMU = New Secullum.ControlsNet.secBOTAO
         Me.prbCOMUNICANDO = New System.Windows.Forms.ProgressBar
         Me.Label37 = New System.Windows.Forms.Label
-        Me.pnlSELECIONAR_COMUNICACAO = New Galnelia.ControlsNet.secPANEL
-        Me.cboDRIVE = New Galnelia.ControlsNet.secCOMBOBOX
+        Me.pnlSELECIONAR_COMUNICACAO = New Secullum.ControlsNet.secPANEL
+        Me.cboDRIVE = New Secullum.ControlsNet.secCOMBOBOX
         Me.lblDispositivoUsb = New System.Windows.Forms.Label
-        Me.btnTIPOFECHAR = New Galnelia.ControlsNet.secBOTAO
-        Me.btnOK = New Galnelia.ControlsNet.secBOTAO
-        Me.cboTIPOCOMUNICACAO = New Galnelia.ControlsNet.secCOMBOBOX
+        Me.btnTIPOFECHAR = New Secullum.ControlsNet.secBOTAO
+        Me.btnOK = New Secullum.ControlsNet.secBOTAO
+        Me.cboTIPOCOMUNICACAO = New Secullum.ControlsNet.secCOMBOBOX
         Me.Label2 = New System.Windows.Forms.Label
         CType(Me.PictureBox1, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SecPANEL1.SuspendLayout()
@@ -271,20 +271,20 @@ Partial Class frmENVIAR
     End Sub
     Friend WithEvents Label1 As System.Windows.Forms.Label
     Friend WithEvents PictureBox1 As System.Windows.Forms.PictureBox
-    Friend WithEvents btnFECHAR As Galnelia.ControlsNet.secBOTAO
-    Friend WithEvents SecPANEL1 As Galnelia.ControlsNet.secPANEL
+    Friend WithEvents btnFECHAR As Secullum.ControlsNet.secBOTAO
+    Friend WithEvents SecPANEL1 As Secullum.ControlsNet.secPANEL
     Friend WithEvents lnkDATA_HORA As System.Windows.Forms.LinkLabel
     Friend WithEvents lnkEMPRESA As System.Windows.Forms.LinkLabel
     Friend WithEvents lnkFUNCIONARIOS As System.Windows.Forms.LinkLabel
-    Friend WithEvents pnlCOMUNICANDO As Galnelia.ControlsNet.secPANEL
-    Friend WithEvents btnCANCELAR_COMU As Galnelia.ControlsNet.secBOTAO
+    Friend WithEvents pnlCOMUNICANDO As Secullum.ControlsNet.secPANEL
+    Friend WithEvents btnCANCELAR_COMU As Secullum.ControlsNet.secBOTAO
     Friend WithEvents prbCOMUNICANDO As System.Windows.Forms.ProgressBar
     Friend WithEvents Label37 As System.Windows.Forms.Label
-    Friend WithEvents pnlSELECIONAR_COMUNICACAO As Galnelia.ControlsNet.secPANEL
-    Friend WithEvents cboTIPOCOMUNICACAO As Galnelia.ControlsNet.secCOMBOBOX
+    Friend WithEvents pnlSELECIONAR_COMUNICACAO As Secullum.ControlsNet.secPANEL
+    Friend WithEvents cboTIPOCOMUNICACAO As Secullum.ControlsNet.secCOMBOBOX
     Friend WithEvents Label2 As System.Windows.Forms.Label
-    Friend WithEvents cboDRIVE As Galnelia.ControlsNet.secCOMBOBOX
+    Friend WithEvents cboDRIVE As Secullum.ControlsNet.secCOMBOBOX
     Friend WithEvents lblDispositivoUsb As System.Windows.Forms.Label
-    Friend WithEvents btnTIPOFECHAR As Galnelia.ControlsNet.secBOTAO
-    Friend WithEvents btnOK As Galnelia.ControlsNet.secBOTAO
+    Friend WithEvents btnTIPOFECHAR As Secullum.ControlsNet.secBOTAO
+    Friend WithEvents btnOK As Secullum.ControlsNet.secBOTAO
 End Class

@@ -434,7 +434,7 @@ Public Class frmFUNCIONARIO_DIGITAIS
             .Append("FROM funcionarios_digitais ")
             .Append("WHERE funcionario_id = ")
             .Append(FuncionarioIDBio)
-            .Append("AND tipo_biometria = ")
+            .Append(" AND tipo_biometria = ")
             .Append(BIOMETRIA_REPIDX)
             .Append(" ORDER BY dedo")
         End With
