@@ -2,11 +2,13 @@
 ' takes the program's SQL to a local SQLite engine (Mono.Data.Sqlite): clsACCESS opens the file
 ' its connection string names as Data Source, and clsSQLSERVER, clsORACLE and clsMS_ORACLE, which
 ' stand in for database servers that can't be had here, open <database name>.db beside psec.dat.
-' Access's UCASE is supplied as a function.
+' Access's UCASE is supplied as a function, and a text compared with "= 'literal'" is compared
+' without regard to case, as Access and SQL Server compare it.
 Imports System.Data.Common
 Imports System.Globalization
 Imports System.IO
 Imports System.Text
+Imports System.Text.RegularExpressions
 Imports Mono.Data.Sqlite
 
 Namespace Secullum.DBA
@@ -84,7 +86,7 @@ Namespace Secullum.DBA
         End Function
 
         Private Shared Function CriarComando(ByVal conexao As SqliteConnection, ByVal sql As String, ByVal parametros As IList(Of Object)) As SqliteCommand
-            Dim comando As New SqliteCommand(sql, conexao)
+            Dim comando As New SqliteCommand(Regex.Replace(sql, "=\s*'(?:[^']|'')*'", "$0 COLLATE NOCASE"), conexao)
             For i As Integer = 0 To parametros.Count - 1
                 comando.Parameters.AddWithValue("@p" & i, If(parametros(i), DBNull.Value))
             Next
