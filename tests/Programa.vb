@@ -41,8 +41,15 @@ End Class
 Public Class Assert
 
     Public Shared Sub Equal(Of T)(ByVal esperado As T, ByVal obtido As T)
-        If Not Object.Equals(esperado, obtido) Then Throw New Exception(String.Format("Esperado: <{0}>, obtido: <{1}>", esperado, obtido))
+        If Object.Equals(esperado, obtido) Then Return
+        If TypeOf esperado Is Array AndAlso TypeOf obtido Is Array AndAlso CType(CObj(esperado), Array).Cast(Of Object).SequenceEqual(CType(CObj(obtido), Array).Cast(Of Object)) Then Return
+        Throw New Exception(String.Format("Esperado: <{0}>, obtido: <{1}>", Texto(esperado), Texto(obtido)))
     End Sub
+
+    Private Shared Function Texto(ByVal valor As Object) As String
+        If TypeOf valor Is Array Then Return String.Join(", ", CType(valor, Array).Cast(Of Object))
+        Return If(valor, "Nothing").ToString()
+    End Function
 
     Public Shared Sub [True](ByVal condicao As Boolean, Optional ByVal mensagem As String = "Esperado: True")
         If Not condicao Then Throw New Exception(mensagem)

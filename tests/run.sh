@@ -12,6 +12,6 @@ fi
 if ! locale -a | grep -qi '^pt_BR.utf8$'; then
   sed -i 's/^# *pt_BR.UTF-8/pt_BR.UTF-8/' /etc/locale.gen && locale-gen >/dev/null
 fi
-dotnet build RepIDX.Tests.vbproj -nologo -v q
+dotnet build RepIDX.Tests.vbproj -nologo -v q -clp:ErrorsOnly
 cd bin/Debug
 LANG=pt_BR.UTF-8 MONO_IOMAP=all xvfb-run -a mono RepIDX.Tests.exe "$@"
