@@ -5,5 +5,5 @@ CREATE TABLE equipamentos (id INTEGER PRIMARY KEY, codigo INTEGER, empresa_id IN
 CREATE TABLE equips_empresas (equipamento_id INTEGER, empresa_id INTEGER);
 CREATE TABLE funcionarios (id INTEGER PRIMARY KEY, nome TEXT, pis TEXT, cpf TEXT, n_identificador TEXT, senha_equipamento TEXT,
                            master INTEGER DEFAULT 0, n_provisorio TEXT, empresa_id INTEGER);
-CREATE TABLE funcionarios_digitais (id INTEGER PRIMARY KEY, funcionario_id INTEGER, template_codigo TEXT, dedo INTEGER, template BLOB,
+CREATE TABLE funcionarios_digitais (ID INTEGER PRIMARY KEY, funcionario_id INTEGER, template_codigo TEXT, dedo INTEGER, template BLOB,
                                     template_qualidade INTEGER, tipo_biometria INTEGER);

@@ -97,7 +97,17 @@ Namespace Secullum.DBA
             Using conexao = Abrir(), comando = CriarComando(conexao, comandoSQL, parametros), adaptador As New SqliteDataAdapter(comando)
                 Dim tabela As New DataTable()
                 adaptador.Fill(0, maximoRegistros, tabela)
-                Return tabela
+
+                ' Binary columns come back typed Object, holding Byte(): Mono's DataGridView leaves
+                ' Byte() columns out of the columns it makes, and the forms hide them by name.
+                Dim retorno As DataTable = tabela.Clone()
+                For Each coluna As DataColumn In retorno.Columns
+                    If coluna.DataType Is GetType(Byte()) Then coluna.DataType = GetType(Object)
+                Next
+                For Each linha As DataRow In tabela.Rows
+                    retorno.ImportRow(linha)
+                Next
+                Return retorno
             End Using
         End Function
 

@@ -103,20 +103,31 @@ Public Module Ambiente
     End Function
 
     ''' <summary>
-    ''' Writes a binary PGM image and names it as the finger on the reader; padrao picks the ridges.
+    ''' Writes a binary PGM image and names it as the finger on the reader; each padrao is another finger.
     ''' </summary>
     Public Sub ColocarDedo(ByVal padrao As Integer)
         Dim imagem = Arquivo("dedo" & padrao & ".pgm")
-        Dim pixels(63, 63) As Byte
         Using escrita As New BinaryWriter(File.Create(imagem))
             escrita.Write(Text.Encoding.ASCII.GetBytes("P5 64 64 255" & vbLf))
             For y = 0 To 63
                 For x = 0 To 63
-                    escrita.Write(CByte(If(((x * padrao + y * (padrao + 1)) \ 8) Mod 2 = 0, 40, 220)))
+                    escrita.Write(CByte((x * padrao + y * (7 - padrao)) * 4 Mod 256))
                 Next
             Next
         End Using
         Environment.SetEnvironmentVariable("REPIDX_DEDO", imagem)
+    End Sub
+
+    ''' <summary>
+    ''' A template as the terminal gives it: "ICRS21" and 65 bytes of valor.
+    ''' </summary>
+    Public Function Template(ByVal valor As Byte) As Byte()
+        Return Text.Encoding.ASCII.GetBytes("ICRS21").Concat(Enumerable.Repeat(valor, 65)).ToArray()
+    End Function
+
+    Public Sub GuardarDigital(ByVal funcionario As Integer, ByVal codigo As String, ByVal dedo As Integer, ByVal valor As Byte)
+        Sql(String.Format("INSERT INTO funcionarios_digitais (funcionario_id, template_codigo, dedo, template, template_qualidade, tipo_biometria) " &
+                          "VALUES ({0}, '{1}', {2}, X'{3}', 80, 15)", funcionario, codigo, dedo, BitConverter.ToString(Template(valor)).Replace("-", "")))
     End Sub
 
     ''' <summary>
