@@ -129,7 +129,7 @@ Namespace Secullum.DBA
         ''' A number typed with a decimal comma, written with a point for SQL.
         ''' </summary>
         Public Function ValorSQL(ByVal valor As String) As String Implements IDBConnection.ValorSQL
-            Return valor.Replace(".", "").Replace(",", ".")
+            Return valor.Replace(",", ".")
         End Function
 
         ''' <summary>
