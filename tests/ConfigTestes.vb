@@ -25,6 +25,18 @@ Public Class ConfigTestes
     End Sub
 
     <Fact>
+    Public Sub EquipamentoSemConfigAbreComOPadraoEConcluirSalva()
+        Sql("INSERT INTO equipamentos (id, codigo, empresa_id) VALUES (2, 2, 1)")
+        _numeroEquipamento = 2
+        Dim form = Abrir(Of frmCONFIG)()
+        Assert.Equal("", form.txtENDERECOIP.Text)
+        form.txtENDERECOIP.Text = "127.0.0.1"
+        form.txtPORTA.Text = "1818"
+        Clicar(form, "btnCONCLUIR_Click")
+        Assert.Equal("127.0.0.1\1818\", Sql("SELECT config FROM equipamentos WHERE codigo = 2").Rows(0)(0).ToString().Substring(0, 15))
+    End Sub
+
+    <Fact>
     Public Sub CampoInvalidoDaSuaMensagemENaoSalva()
         Dim antes = Configuracao()
         Dim form = Abrir(Of frmCONFIG)()
