@@ -85,9 +85,9 @@ Namespace Secullum.DBA
             Return conexao
         End Function
 
-        Private Shared Function CriarComando(ByVal conexao As SqliteConnection, ByVal sql As String, ByVal parametros As IList(Of Object)) As SqliteCommand
+        Private Shared Function CriarComando(ByVal conexao As SqliteConnection, ByVal sql As String, ByVal parametros() As Object) As SqliteCommand
             Dim comando As New SqliteCommand(Regex.Replace(sql, "=\s*'(?:[^']|'')*'", "$0 COLLATE NOCASE"), conexao)
-            For i As Integer = 0 To parametros.Count - 1
+            For i As Integer = 0 To parametros.Length - 1
                 comando.Parameters.AddWithValue("@p" & i, If(parametros(i), DBNull.Value))
             Next
             Return comando
@@ -166,9 +166,7 @@ Namespace Secullum.DBA
                 sql.Append(condicao.Item1 & " " & condicao.Item3 & " @p" & valores.Count)
                 valores.Add(condicao.Item2)
             Next
-            Using conexao = Abrir(), comando = CriarComando(conexao, sql.ToString(), valores)
-                Return comando.ExecuteNonQuery()
-            End Using
+            Return Executa(sql.ToString(), valores.ToArray())
         End Function
     End Class
 

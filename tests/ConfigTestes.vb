@@ -1,7 +1,7 @@
 Public Class ConfigTestes
 
-    Private Shared Function Configuracao() As String
-        Return Sql("SELECT config FROM equipamentos WHERE codigo = 1").Rows(0)(0).ToString()
+    Private Shared Function Configuracao(Optional ByVal codigo As Integer = 1) As String
+        Return Sql("SELECT config FROM equipamentos WHERE codigo = " & codigo).Rows(0)(0).ToString()
     End Function
 
     <Fact>
@@ -33,7 +33,7 @@ Public Class ConfigTestes
         form.txtENDERECOIP.Text = "127.0.0.1"
         form.txtPORTA.Text = "1818"
         Clicar(form, "btnCONCLUIR_Click")
-        Assert.Equal("127.0.0.1\1818\", Sql("SELECT config FROM equipamentos WHERE codigo = 2").Rows(0)(0).ToString().Substring(0, 15))
+        Assert.Equal("127.0.0.1\1818\", Configuracao(2).Substring(0, 15))
     End Sub
 
     <Fact>
