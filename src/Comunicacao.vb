@@ -323,7 +323,7 @@ Public Class Comunicacao
             AdicionarLinhaDataTable(dataTableSTATUS, "Total Impresso (m)", ConverterUltimoNumeroDecimal(result.TotalPaper.ToString()))
             AdicionarLinhaDataTable(dataTableSTATUS, "Quantidade de Cortes", result.Cuts.ToString())
             AdicionarLinhaDataTable(dataTableSTATUS, "Status Papel", If(result.PaperOK.GetValueOrDefault(), "Ok", "Erro"))
-            AdicionarLinhaDataTable(dataTableSTATUS, "Pouco Papel", If(Not result.LowPaper.HasValue, "Não", "Sim"))
+            AdicionarLinhaDataTable(dataTableSTATUS, "Pouco Papel", If(result.LowPaper.GetValueOrDefault(), "Sim", "Não"))
             AdicionarLinhaDataTable(dataTableSTATUS, "Memória Usada", result.UsoMemory.ToString())
             AdicionarLinhaDataTable(dataTableSTATUS, "Uso MRP", result.UsoMRP.ToString() & "%")
             AdicionarLinhaDataTable(dataTableSTATUS, "NSR Atual", result.LastNSR.ToString())
@@ -363,9 +363,9 @@ Public Class Comunicacao
         Try
             Dim result = RestJSON.SendJson(Of InfoResult)(IpComunicacaoIdClass, "get_system_information", m_comRepIDX.iDClassSession)
 
-            Dim pouco As String = If(Not result.LowPaper.HasValue, "", "Pouco Papel,")
+            Dim pouco As String = If(result.LowPaper.GetValueOrDefault(), "Pouco Papel,", "")
             Dim erro As String = If(result.PaperOK.GetValueOrDefault(), "", "Papel com Erro, ")
-            status = String.Format("{0} {1}{2} cortes ({3} cm.)", pouco, erro, result.Cuts, ConverterUltimoNumeroDecimal(result.CoilPaper.ToString()))
+            status = String.Format("{0} {1}{2} cortes ({3} m.)", pouco, erro, result.Cuts, ConverterUltimoNumeroDecimal(result.CoilPaper.ToString()))
 
         Catch ex As Exception
             retorno.MsgErro = "Houve um erro ao enviar as configurações" & vbNewLine & vbNewLine & "Mensagem: " & ex.Message
@@ -692,10 +692,12 @@ Public Class Comunicacao
                 Dim arquivoDigitaisIV As New System.IO.FileStream(dispositivo & "digitais.dat", System.IO.FileMode.Create)
                 Dim escritaDigitaisIV As New System.IO.BinaryWriter(arquivoDigitaisIV)
 
-                RepCidUsbUserManagement.GravarDados(listaUsuarios, escritaUsuariosIV, escritaDigitaisIV)
-
-                escritaUsuariosIV.Close()
-                escritaDigitaisIV.Close()
+                Try
+                    RepCidUsbUserManagement.GravarDados(listaUsuarios, escritaUsuariosIV, escritaDigitaisIV)
+                Finally
+                    escritaUsuariosIV.Close()
+                    escritaDigitaisIV.Close()
+                End Try
 
                 System.IO.File.Delete(dispositivo & "digitais.dat")
 
@@ -1001,6 +1003,7 @@ Public Class Comunicacao
 
         Try
             retorno = Conectar()
+            m_cancelar = False
             If retorno.Erro Then Return retorno
 
             For Each digital As DataRow In listaDigitaisEnviar.Rows
@@ -1194,14 +1197,14 @@ Public Class Comunicacao
                     qualidade = RestJSON.LastQuality
                 End If
 
-                If m_comRepIDX IsNot Nothing Then m_comRepIDX.Desconectar()
-
             End If
 
         Catch ex As Exception
             retorno.MsgErro = "Houve um erro ao capturar digital" & vbNewLine & vbNewLine & "Mensagem: " & ex.Message
             retorno.Erro = True
             GravaErro(ex)
+        Finally
+            If m_comRepIDX IsNot Nothing Then m_comRepIDX.Desconectar()
         End Try
         Return retorno
     End Function

@@ -87,23 +87,26 @@ Public Class FutronicFS80
 
         Dim inicio As TimeSpan = New TimeSpan(Now.Ticks)
 
-        While (Now.Subtract(inicio)).Second < TIMEOUT_CAPTURA
-            ''enquanto estiver dentro do timeout da captura
-            ''verifica se existe dedo presente no scanner
+        Try
+            While (Now.Subtract(inicio)).Second < TIMEOUT_CAPTURA
+                ''enquanto estiver dentro do timeout da captura
+                ''verifica se existe dedo presente no scanner
 
-            If TemDedoPresente() Then
-                ''quando existir captura a imagem do dedo
-                imagem = BuscarImagem()
-                ''aguarda 200ms para as próximas capturas
-                Threading.Thread.Sleep(200)
-                ' Only one capture per call: stop at the first finger detected.
-                Exit While
-            End If
+                If TemDedoPresente() Then
+                    ''quando existir captura a imagem do dedo
+                    imagem = BuscarImagem()
+                    ''aguarda 200ms para as próximas capturas
+                    Threading.Thread.Sleep(200)
+                    ' Only one capture per call: stop at the first finger detected.
+                    Exit While
+                End If
 
-        End While
-
-        ' The device is closed on every path after a successful open, including timeout.
-        FinalizarScanner()
+            End While
+        Finally
+            ' The device is closed on every path after a successful open, including timeout
+            ' and a failed capture.
+            FinalizarScanner()
+        End Try
 
         ' Success means a bitmap was captured. After a timeout, Imagem is still Nothing.
         Return imagem.Imagem IsNot Nothing
@@ -140,7 +143,7 @@ Public Class FutronicFS80
 
     Private Function BuscarImagem() As ImagemDigital
         ' For a structure, Nothing is the default value, so Imagem is Nothing and the caller
-        ' reports failure.
+        ' reports failure, as it does when the size query or the frame read fails.
         If EstaConectado() = False Then Return Nothing
 
         Dim imagem As New ImagemDigital
@@ -148,13 +151,13 @@ Public Class FutronicFS80
         Dim imageSize = New _FTRSCAN_IMAGE_SIZE
 
         ''obtém o tamanho e as dimensões da imagem no dispositivo
-        ftrScanGetImageSize(Me.m_scanner, imageSize)
+        If Not ftrScanGetImageSize(Me.m_scanner, imageSize) Then Return Nothing
 
         ''cria o buffer para armazenar os dados da imagem
         Dim szBuffer As Byte() = New Byte(imageSize.nImageSize - 1) {}
 
         ''obtém o buffer da imagem do sensor
-        ftrScanGetFrame(Me.m_scanner, szBuffer, sFrameParameters)
+        If Not ftrScanGetFrame(Me.m_scanner, szBuffer, sFrameParameters) Then Return Nothing
 
         ''cria um bitmap com as dimensões da imagem
         Dim bmp As New Bitmap(imageSize.nWidth, imageSize.nHeight)

@@ -71,9 +71,10 @@ Public Class frmENVIAR
     Private Sub lnkFUNCIONARIOS_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lnkFUNCIONARIOS.LinkClicked
         Call HabilitaLinks(False)
         ' The selection panel appears only with the USB configuration. The links stay disabled
-        ' until OK sends or the panel's Fechar re-enables them.
+        ' until OK sends or the panel's Fechar re-enables them. Unattended, no one chooses, so
+        ' the list goes over TCP/IP.
         pnlSELECIONAR_COMUNICACAO.Visible = _objCOM.Configuracao.ComunicacaoUSB
-        If _objCOM.Configuracao.ComunicacaoUSB = False Then
+        If _objCOM.Configuracao.ComunicacaoUSB = False OrElse modPRINCIPAL._silence Then
             cboDRIVE.SelectedIndex = -1
             cboTIPOCOMUNICACAO.SelectedIndex = -1
             Call ProcessarEnvioFuncionarios()
@@ -157,14 +158,14 @@ Public Class frmENVIAR
     Private Sub EnviarDataHora()
         _ret = _objCOM.Conectar
         If _ret.Erro = False Then
-            btnCANCELAR_COMU.Enabled = True
+            Invoke(Sub() btnCANCELAR_COMU.Enabled = True)
             _ret = _objCOM.EnviarDataHora
         End If
     End Sub
     Private Sub EnviarEmpresa()
         _ret = _objCOM.Conectar
         If _ret.Erro = False Then
-            btnCANCELAR_COMU.Enabled = True
+            Invoke(Sub() btnCANCELAR_COMU.Enabled = True)
             _ret = _objCOM.EnviarEmpresa
         End If
     End Sub

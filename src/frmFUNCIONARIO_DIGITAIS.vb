@@ -200,6 +200,7 @@ Public Class frmFUNCIONARIO_DIGITAIS
     Private Sub btnCANCELAR_COMU_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCANCELAR_COMU.Click
 
         m_cancelou = True
+        m_Comunicacao.Cancelar()
         m_funcionariosDigitais.Cancelar()
         btnCANCELAR_COMU.Enabled = False
 
@@ -265,6 +266,7 @@ Public Class frmFUNCIONARIO_DIGITAIS
         imgDIG_PRINC.Image = Nothing
         cmdCAPTURAR.Enabled = True
         cmdCAPTURAR.Tag = Nothing
+        m_melhorQualidade = 0
 
     End Sub
 
@@ -318,8 +320,8 @@ Public Class frmFUNCIONARIO_DIGITAIS
 
         m_listaDigitais.Rows.Add(template, imagem)
 
-        ' Stores the best quality seen across the captures, and SalvarDigital saves it with the
-        ' merged template.
+        ' Stores the best quality seen across the captures since LimparDigitais, and SalvarDigital
+        ' saves it with the merged template.
         If m_melhorQualidade < qualidade Then
             m_melhorQualidade = qualidade
         End If
@@ -600,17 +602,16 @@ Public Class frmFUNCIONARIO_DIGITAIS
         ' até que o tempo termine. Neste tempo o Application.Doevents é muito importante
         ' pois ele continua verificando se há algum outro processo em execução.
 
-        While resp.IsCompleted = False And m_cancelou = False
+        While resp.IsCompleted = False
 
-            ' Polls every 100 ms. DoEvents lets the Cancel button set m_cancelou while the device
-            ' call runs.
+            ' Polls every 100 ms. DoEvents lets the Cancel button set m_cancelou and stop the device
+            ' call, which is waited for until it has ended.
             Threading.Thread.Sleep(100)
             Application.DoEvents()
 
         End While
 
-        ' After a cancel the device call may still be running; its result is ignored and the grid
-        ' is not reloaded.
+        ' After a cancel the device call's result is ignored and the grid is not reloaded.
         If m_cancelou = True Then
             m_cancelou = False
         Else
@@ -650,7 +651,7 @@ Public Class frmFUNCIONARIO_DIGITAIS
         ' Uma vez chamada a função acima, o programa entra em Loop
         ' até que o tempo termine. Neste tempo o Application.Doevents é muito importante
         ' pois ele continua verificando se há algum outro processo em execução.
-        While resp.IsCompleted = False And m_cancelou = False
+        While resp.IsCompleted = False
             Threading.Thread.Sleep(100)
             Application.DoEvents()
         End While
@@ -697,7 +698,7 @@ Public Class frmFUNCIONARIO_DIGITAIS
         ' Uma vez chamada a função acima, o programa entra em Loop
         ' até que o tempo termine. Neste tempo o Application.Doevents é muito importante
         ' pois ele continua verificando se há algum outro processo em execução.
-        While resp.IsCompleted = False And m_cancelou = False
+        While resp.IsCompleted = False
             Threading.Thread.Sleep(100)
             Application.DoEvents()
         End While

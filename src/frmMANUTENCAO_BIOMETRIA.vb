@@ -56,8 +56,9 @@ Public Class frmMANUTENCAO_BIOMETRIA
             ' thread never blocks on it.
             ar = delegateObj.BeginInvoke(Sub(resultado) delegateObj.EndInvoke(resultado), Nothing)
             ' Polls every 100 ms and pumps messages so the Cancel click can be handled. Cancel
-            ' only ends this wait: the call keeps running and its result is ignored.
-            While Not ar.IsCompleted And m_cancelou = False
+            ' stops the call at its next check; the wait lasts until it has ended, and its result
+            ' is ignored.
+            While Not ar.IsCompleted
                 Threading.Thread.Sleep(100)
                 Application.DoEvents()
             End While
@@ -109,7 +110,7 @@ Public Class frmMANUTENCAO_BIOMETRIA
             delegateObj = New DelegateComunicacao(Sub() retorno = m_comunicacao.ReceberDigitais(listaRelogios))
             ' This still runs when every selected document was unregistered, with an empty list.
             ar = delegateObj.BeginInvoke(Sub(resultado) delegateObj.EndInvoke(resultado), Nothing)
-            While Not ar.IsCompleted And m_cancelou = False
+            While Not ar.IsCompleted
                 Threading.Thread.Sleep(100)
                 Application.DoEvents()
             End While
@@ -154,7 +155,7 @@ Public Class frmMANUTENCAO_BIOMETRIA
 
         delegateObj = New DelegateComunicacao(Sub() retorno = m_comunicacao.EnviarDigitais(dt))
         ar = delegateObj.BeginInvoke(Sub(resultado) delegateObj.EndInvoke(resultado), Nothing)
-        While Not ar.IsCompleted And m_cancelou = False
+        While Not ar.IsCompleted
             Threading.Thread.Sleep(100)
             Application.DoEvents()
         End While
@@ -223,8 +224,9 @@ Public Class frmMANUTENCAO_BIOMETRIA
     Private Sub btnCANCELAR_COMU_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCANCELAR_COMU.Click
         m_cancelou = True
 
-        ' Also signals m_funcionariosDigitais, which the communication calls do not use. Disabling
-        ' the button makes repeat clicks harmless until HabilitarBotoes(False) re-enables it.
+        ' Signals the running communication call and m_funcionariosDigitais. Disabling the button
+        ' makes repeat clicks harmless until HabilitarBotoes(False) re-enables it.
+        m_comunicacao.Cancelar()
         m_funcionariosDigitais.Cancelar()
 
         btnCANCELAR_COMU.Enabled = False
@@ -253,7 +255,7 @@ Public Class frmMANUTENCAO_BIOMETRIA
         delegateObj = New DelegateComunicacao(Sub() retorno = m_comunicacao.ListarDigitais(dt))
         ar = delegateObj.BeginInvoke(Sub(resultado) delegateObj.EndInvoke(resultado), Nothing)
 
-        While Not ar.IsCompleted And m_cancelou = False
+        While Not ar.IsCompleted
             Threading.Thread.Sleep(100)
             Application.DoEvents()
         End While

@@ -355,7 +355,7 @@ Namespace Controlid.iDClass
             info.TotalPaper = estado.Numero("papel_acumulado")
             info.Cuts = estado.Numero("cortes")
             info.PaperOK = info.CoilPaper > 0
-            If info.CoilPaper * 10 < estado.Numero("bobina") Then info.LowPaper = True
+            info.LowPaper = info.CoilPaper * 10 < estado.Numero("bobina")
             info.UsoMemory = estado.Afd.Count
             info.UsoMRP = estado.Afd.Count * 100 \ CAPACIDADE_MRP
             info.LastNSR = estado.UltimoNSR()

@@ -103,15 +103,16 @@ Public Module Ambiente
     End Function
 
     ''' <summary>
-    ''' Writes a binary PGM image and names it as the finger on the reader; each padrao is another finger.
+    ''' Writes a binary PGM image and names it as the finger on the reader; each padrao is another finger,
+    ''' and a larger divisor a fainter one.
     ''' </summary>
-    Public Sub ColocarDedo(ByVal padrao As Integer)
+    Public Sub ColocarDedo(ByVal padrao As Integer, Optional ByVal divisor As Integer = 1)
         Dim imagem = Arquivo("dedo" & padrao & ".pgm")
         Using escrita As New BinaryWriter(File.Create(imagem))
             escrita.Write(Text.Encoding.ASCII.GetBytes("P5 64 64 255" & vbLf))
             For y = 0 To 63
                 For x = 0 To 63
-                    escrita.Write(CByte((x * padrao + y * (7 - padrao)) * 4 Mod 256))
+                    escrita.Write(CByte(((x * padrao + y * (7 - padrao)) * 4 Mod 256) \ divisor))
                 Next
             Next
         End Using

@@ -12,11 +12,12 @@ Public Class CadastroDigitalTestes
     ''' <summary>
     ''' Incluir, three captures (the finger changes to the second's from the second on) and OK.
     ''' </summary>
-    Private Shared Sub Cadastrar(ByVal form As frmFUNCIONARIO_DIGITAIS, ByVal primeiro As Integer, ByVal segundo As Integer)
+    Private Shared Sub Cadastrar(ByVal form As frmFUNCIONARIO_DIGITAIS, ByVal primeiro As Integer, ByVal segundo As Integer,
+                                 Optional ByVal divisor As Integer = 1)
         Clicar(form, "btnINCLUIR_Click")
-        ColocarDedo(primeiro)
+        ColocarDedo(primeiro, divisor)
         Clicar(form, "cmdCAPTURAR_Click")
-        ColocarDedo(segundo)
+        ColocarDedo(segundo, divisor)
         Clicar(form, "cmdCAPTURAR_Click")
         Clicar(form, "cmdCAPTURAR_Click")
         Assert.Equal(6, form.pnlDIG_CAPS.Controls.Count)
@@ -52,10 +53,11 @@ Public Class CadastroDigitalTestes
         Assert.Equal("Falha ao conectar com o leitor biométrico.", Caixas.Single())
 
         Cadastrar(form, 3, 3)
-        Cadastrar(form, 4, 4)
+        Cadastrar(form, 4, 4, divisor:=4)
         Assert.Equal(1, Caixas.Count)
         Assert.Equal({"A", "B"}, Grade(form).Rows.Cast(Of DataRow).Select(Function(r) r("dedo_nome").ToString()).ToArray())
-        Assert.True(CInt(Grade(form).Rows(0)("template_qualidade")) > 0)
+        Assert.True(CInt(Grade(form).Rows(0)("template_qualidade")) > CInt(Grade(form).Rows(1)("template_qualidade")))
+        Assert.True(CInt(Grade(form).Rows(1)("template_qualidade")) > 0)
         Cadastrar(form, 3, 6)
         Assert.Equal("As digitais não conferem ou a qualidade está muito baixa. Tente novamente.", Caixas.Last())
 

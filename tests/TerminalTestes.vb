@@ -40,6 +40,7 @@ Public Class TerminalTestes
         Clicar(form, "lnkSTATUS_LinkClicked")
         status = CType(form.dgvSTATUS.DataSource, DataTable)
         Assert.Equal("300,0", status.Select("Propriedade = 'Restante da Bobina (m)'")(0)(1))
+        Assert.Equal("Não", status.Select("Propriedade = 'Pouco Papel'")(0)(1))
         Assert.Equal("0", status.Select("Propriedade = 'Usuários Cadastrados'")(0)(1))
 
         form.txtSENHA.Text = "errada"
@@ -91,6 +92,7 @@ Public Class TerminalTestes
         Assert.Equal("7", Usuario("20987654327")(2))
 
         File.WriteAllLines(Arquivo("fun_sai.txt"), {Funcionario("7", "MARIA", "20987654327", "E"), Funcionario("8", "NINGUEM", "11111111116", "E")})
+        Configurar(Sub(c) c.ComunicacaoUSB = True)
         Assert.Equal(0, Executar("1 ENV /lista"))
         Assert.Equal("Funcionários enviados com sucesso", UltimaMensagem())
         Assert.True(Usuario("20987654327") Is Nothing)
@@ -182,6 +184,8 @@ Public Class TerminalTestes
         Sql("INSERT INTO equipamentos (id, codigo, empresa_id, config) VALUES (2, 2, 1, '127.0.0.1\1819\0\\\False\10\admin\admin\0\0\0\False\')")
         Assert.Equal(0, Executar("bob=1,2"))
         Assert.Equal({"1|0 cortes (300 m. de 300 m.)", "2|0 cortes (300 m. de 300 m.)"}, File.ReadAllLines(Arquivo("status_bobina.txt")))
+        Assert.Equal(0, Executar("bob=1 /iDClass"))
+        Assert.Equal({"1| 0 cortes (300,0 m.)"}, File.ReadAllLines(Arquivo("status_bobina.txt")))
     End Sub
 
 End Class
