@@ -445,7 +445,7 @@ Public Class Comunicacao
         Dim retorno As New RetornoComunicacao()
 
         Try
-            Dim opcao, tipo As Integer ' Tipo = 1 - CPF, 2 - CNPJ
+            Dim tipo As Integer ' Tipo = 1 - CPF, 2 - CNPJ
 
             Dim endereco As String
             Dim razaosocial As String
@@ -509,7 +509,7 @@ Public Class Comunicacao
     Public Function EnviarFuncionarios(ByVal dispositivo As String, ByVal codigoEquipamento As Integer) As RetornoComunicacao
 
         Dim retorno As New RetornoComunicacao()
-        Dim nome, identificador, pis, verifica, difdepto, linhaUsr As String
+        Dim nome, identificador, pis, acao, senha, linhaUsr As String
         Dim barras As String
         Dim acesso As Integer = 0
         Dim erro As Boolean
@@ -546,9 +546,9 @@ Public Class Comunicacao
 
                     nome = Tira_Acentos(linhaUsr.Substring(24, 50).Trim())
                     pis = Somente_Numeros(linhaUsr.Substring(74, 20).Trim())
-                    verifica = linhaUsr.Substring(95, 1)
-                    difdepto = linhaUsr.Substring(96, 6)
-                    Dim extra As String = linhaUsr.Substring(105)
+                    acao = linhaUsr.Substring(95, 1)
+                    senha = linhaUsr.Substring(96, 6)
+                    Dim numeroProvisorio As String = linhaUsr.Substring(105)
 
                     If linhaUsr.Substring(94, 1).ToUpper() = "S" Then
                         acesso = 1 ' Autorizado
@@ -558,10 +558,10 @@ Public Class Comunicacao
 
                     ' The password field must be numeric, or Integer.Parse throws and ends the
                     ' run. All zeros means no password.
-                    If Integer.Parse(difdepto) = 0 Then
-                        difdepto = String.Empty
+                    If Integer.Parse(senha) = 0 Then
+                        senha = String.Empty
                     Else
-                        difdepto = TiraZerosEsquerda(difdepto)
+                        senha = TiraZerosEsquerda(senha)
                     End If
 
                     ' Verifica se CPF está correto
@@ -583,7 +583,7 @@ Public Class Comunicacao
                     ' replaced with "0" below, so the badges still carry the real number.
                     barras = FormatarBarras(identificador)
 
-                    If verifica <> "E" Then
+                    If acao <> "E" Then
 
                         If Not ValidaNIdentificador(identificador) Then
                             retorno.MsgErro = "Não foi possível enviar funcionários. O N° Identificador deve conter somente números positivos, com valor máximo de " & ChrW(&H202D) & "2.147.483.647" & ChrW(&H202C) & "."
@@ -600,11 +600,11 @@ Public Class Comunicacao
                                 ' Padding to 20 digits keeps the right-hand slicing in
                                 ' FormatarBarras and RetornarNumeroLidoRfId valid for short
                                 ' numbers.
-                                extra = extra.ToString().PadLeft(20, "0"c)
-                                barras = FormatarBarras(extra)
+                                numeroProvisorio = numeroProvisorio.PadLeft(20, "0"c)
+                                barras = FormatarBarras(numeroProvisorio)
                             Case NProvisorio.EnviarComoRFID
-                                extra = extra.ToString().PadLeft(20, "0"c)
-                                rfid = RetornarNumeroLidoRfId(extra)
+                                numeroProvisorio = numeroProvisorio.PadLeft(20, "0"c)
+                                rfid = RetornarNumeroLidoRfId(numeroProvisorio)
                         End Select
 
                         ' Verifica se a marcação está bloqueada por teclado
@@ -617,7 +617,7 @@ Public Class Comunicacao
                             pessoa.PIS = Convert.ToUInt64(pis)
                             pessoa.Nome = nome
                             pessoa.Codigo = CUInt(identificador)
-                            pessoa.Senha = difdepto
+                            pessoa.Senha = senha
                             pessoa.Barras = barras
                             pessoa.RFID = rfid
                             pessoa.Priv = 0
@@ -633,10 +633,10 @@ Public Class Comunicacao
                             ' O parâmetro permission(grupo do usuário) é populado com o valor de privilegio apenas.
                             If EhModeloRepiDClass Then
                                 Dim grupos As String() = Nothing
-                                m_comRepIDX.iDClass_GravarUsuario(Convert.ToInt64(pis), nome, CLng(identificador), CInt(identificador), difdepto, barras, rfid,
+                                m_comRepIDX.iDClass_GravarUsuario(Convert.ToInt64(pis), nome, CLng(identificador), CInt(identificador), senha, barras, rfid,
                                                                   acesso, grupos, erro)
                             Else
-                                m_comRepIDX.GravarUsuario(Convert.ToInt64(pis), nome, CInt(identificador), difdepto, barras, CInt(rfid), acesso, erro)
+                                m_comRepIDX.GravarUsuario(Convert.ToInt64(pis), nome, CInt(identificador), senha, barras, CInt(rfid), acesso, erro)
                             End If
 
                             ' A rejected record returns before envio_ok.txt is written, so
@@ -661,7 +661,7 @@ Public Class Comunicacao
 
                             'apaga funcionário do REPI caso tenha sido excluido no CC
 
-                            If m_comRepIDX.LerDadosUsuario(Convert.ToInt64(pis), nome, CInt(identificador), difdepto, barras, CInt(identificador), 0) Then
+                            If m_comRepIDX.LerDadosUsuario(Convert.ToInt64(pis), nome, CInt(identificador), senha, barras, CInt(identificador), 0) Then
 
                                 m_comRepIDX.RemoverUsuario(Convert.ToInt64(pis), erro)
 
@@ -834,7 +834,7 @@ Public Class Comunicacao
 
         Dim pis As Long
         Dim nome As String = ""
-        Dim difdepto As String = ""
+        Dim senha As String = ""
         Dim barras As String = ""
         Dim idUsuario, privilegio, verifica, tamNome As Integer
         Dim numeroTemplate, numeroDigitais As Integer
@@ -852,7 +852,7 @@ Public Class Comunicacao
 
             If m_comRepIDX.CarregarUsuarios(True, numeroTemplate) Then
 
-                While m_comRepIDX.LerUsuario(pis, nome, idUsuario, difdepto, barras, privilegio, verifica, tamNome)
+                While m_comRepIDX.LerUsuario(pis, nome, idUsuario, senha, barras, privilegio, verifica, tamNome)
 
                     If m_cancelar Then
                         Exit While
@@ -912,7 +912,7 @@ Public Class Comunicacao
                     Exit For
                 End If
 
-                m_comRepIDX.CarregarTemplatesUsuario(Convert.ToInt64(listaDigitaisReceber(indice).ToString()), qtdDigitais)
+                m_comRepIDX.CarregarTemplatesUsuario(Convert.ToInt64(listaDigitaisReceber(indice)), qtdDigitais)
 
                 For digitalAtual As Integer = 1 To qtdDigitais
 
@@ -960,7 +960,7 @@ Public Class Comunicacao
                     Exit For
                 End If
 
-                m_comRepIDX.ApagarTemplatesUsuario(Convert.ToInt64(listaDigitaisApagar(indice).ToString()), erro)
+                m_comRepIDX.ApagarTemplatesUsuario(Convert.ToInt64(listaDigitaisApagar(indice)), erro)
 
                 If Not erro Then
                     retorno.MsgErro = "Falha ao apagar biometrias."
@@ -996,7 +996,7 @@ Public Class Comunicacao
         Dim documentoJaApagadoDigitais As Boolean
 
         Dim nome As String = String.Empty
-        Dim difDepto As String = String.Empty
+        Dim senha As String = String.Empty
         Dim barras As String = String.Empty
         Dim identificador, privilegio, verifica As Integer
         Dim envioOk As Boolean
@@ -1041,7 +1041,7 @@ Public Class Comunicacao
                 End If
 
                 ' Verifica se existe funcionário cadastrado no equipamento
-                If Not m_comRepIDX.LerDadosUsuario(Convert.ToInt64(documento), nome, identificador, difDepto, barras, privilegio, verifica) Then
+                If Not m_comRepIDX.LerDadosUsuario(Convert.ToInt64(documento), nome, identificador, senha, barras, privilegio, verifica) Then
 
                     ' Caso não exista, envia funcionário do banco para o equipamento
                     envioOk = EnviarFuncionarioDoBanco(documento)
@@ -1145,11 +1145,7 @@ Public Class Comunicacao
 
                 leitorIdBio.CapturarDigital(imagemDigital)
 
-                Dim bitmapCapturado As Bitmap
-
-                bitmapCapturado = leitorIdBio.ImageBufferToBitmap(imagemDigital.imageBuf, imagemDigital.largura, imagemDigital.altura)
-
-                imagem = bitmapCapturado
+                imagem = leitorIdBio.ImageBufferToBitmap(imagemDigital.imageBuf, imagemDigital.largura, imagemDigital.altura)
 
                 template = Convert.FromBase64String(imagemDigital.template)
 
@@ -1161,7 +1157,7 @@ Public Class Comunicacao
 
                 Dim futronic = New FutronicFS80()
 
-                Dim reposicao As Byte() = Nothing
+                Dim templateExtraido As Byte() = Nothing
 
                 Dim DedoCapturado As FutronicFS80.ImagemDigital = New FutronicFS80.ImagemDigital()
 
@@ -1175,21 +1171,21 @@ Public Class Comunicacao
                     Return retorno
                 End If
 
-                If Not m_comRepIDX.ExtractTemplate(DedoCapturado.Dados, DedoCapturado.Largura, DedoCapturado.Altura, reposicao) Then
+                If Not m_comRepIDX.ExtractTemplate(DedoCapturado.Dados, DedoCapturado.Largura, DedoCapturado.Altura, templateExtraido) Then
                     retorno.Erro = True
                     retorno.MsgErro = "Erro ao extrair template."
                     Return retorno
                 End If
 
                 ' Extracted templates of 60 bytes or fewer are rejected as too poor.
-                If reposicao.Length <= 60 Then
+                If templateExtraido.Length <= 60 Then
                     retorno.Erro = True
                     retorno.MsgErro = "Qualidade do template insuficiente."
                     Return retorno
                 End If
 
                 imagem = DedoCapturado.Imagem
-                template = reposicao
+                template = templateExtraido
 
                 ' Quality is set only on the iDClass model. Otherwise the caller's value is
                 ' left as it was.
@@ -1271,12 +1267,11 @@ Public Class Comunicacao
 
             Conectado = False
 
-            Dim iPreFim As String = Configuracao.IP
-            Dim ip_VER As System.Net.IPAddress = Nothing
+            Dim enderecoIp As System.Net.IPAddress = Nothing
 
             ' Only the RepCid path uses the resolved address, which is the first address DNS
             ' returns. The iDClass path uses Configuracao.IP unchanged inside the https URL.
-            If Not System.Net.IPAddress.TryParse(iPreFim, ip_VER) Then
+            If Not System.Net.IPAddress.TryParse(ip, enderecoIp) Then
                 ip = System.Net.Dns.GetHostEntry(Configuracao.IP).AddressList(0).ToString()
             End If
 
@@ -1517,7 +1512,7 @@ Public Class Comunicacao
         Dim valorTipoHamster As Integer
         If consulta.Rows.Count <> 0 Then valorTipoHamster = Convert.ToInt32(consulta.Rows(0)(0).ToString())
 
-        If valorTipoHamster = 1 Then
+        If valorTipoHamster = TipoBiometria.IdBio Then
             Return TipoBiometria.IdBio
         Else
             Return TipoBiometria.Futronic
