@@ -128,19 +128,19 @@ Public Class frmFUNCIONARIO_DIGITAIS
 
     Private Sub btnEXC_OK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnEXC_OK.Click
 
-        Dim ORG As New FuncionariosDigitais
-        Dim idFun As Integer = ORG.RetornarIdFuncionario(m_documento)
+        Dim digitais As New FuncionariosDigitais
+        Dim idFun As Integer = digitais.RetornarIdFuncionario(m_documento)
 
         If optEXC_ULTIMO.Checked = True Then
 
             ' The grid is ordered by finger, so the last row is the highest-numbered print.
-            Dim strTemp As String = dgvGRADE.Rows(dgvGRADE.Rows.Count - 1).Cells("template_codigo").Value
+            Dim templateCodigo As String = dgvGRADE.Rows(dgvGRADE.Rows.Count - 1).Cells("template_codigo").Value
 
-            ORG.ExcluirDigital(strTemp)
+            digitais.ExcluirDigital(templateCodigo)
 
         Else
 
-            ORG.ExcluirTodasDigitais(idFun.ToString)
+            digitais.ExcluirTodasDigitais(idFun)
 
         End If
 
@@ -176,7 +176,7 @@ Public Class frmFUNCIONARIO_DIGITAIS
 
     End Sub
 
-    Private Sub frmPESSOA_DIGITAIS_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmFUNCIONARIO_DIGITAIS_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         CarregaFuncionario()
         AtualizarGrade()
@@ -295,7 +295,6 @@ Public Class frmFUNCIONARIO_DIGITAIS
         ' a finger.
         pnlAVISO.Refresh()
 
-        template = Nothing
         Dim qualidade As Integer
         retorno = m_Comunicacao.CapturarDigital(template, imagem, qualidade)
 
@@ -381,7 +380,7 @@ Public Class frmFUNCIONARIO_DIGITAIS
 
     Private Sub SalvarDigital(ByVal template As Byte())
 
-        Dim ORG As New FuncionariosDigitais
+        Dim digitais As New FuncionariosDigitais
         Dim DADOS As New FuncionariosDigitais.DadosDigital
         Dim Resp As FuncionariosDigitais.ResultadoGravacaoDigital
         Dim DigitaisPessoa As Integer
@@ -390,7 +389,7 @@ Public Class frmFUNCIONARIO_DIGITAIS
 
         ' The new print gets the next number after the last one stored. Example: document "123"
         ' with last print 3 gives code "123 - 4" and finger 4.
-        DigitaisPessoa = ORG.RetornarUltimaDigital(FuncionarioIDBio) + 1
+        DigitaisPessoa = digitais.RetornarUltimaDigital(FuncionarioIDBio) + 1
         CodigoTemplate = m_documento & " - " & DigitaisPessoa
         intDedo = DigitaisPessoa
 
@@ -403,7 +402,7 @@ Public Class frmFUNCIONARIO_DIGITAIS
 
         ' A zero m_digitalID inserts a new print, and any other value updates that record.
         If m_digitalID = Nothing Then
-            Resp = ORG.IncluirDigital(DADOS)
+            Resp = digitais.IncluirDigital(DADOS)
         Else
             ' This is the editing path: the finger number comes back from the stored letter, so
             ' "C" gives 67 - 64 = 3. The template code is rebuilt from that number rather than
@@ -411,7 +410,7 @@ Public Class frmFUNCIONARIO_DIGITAIS
             intDedo = Asc(m_dedo) - 64
             DADOS.TemplateCodigo = m_documento & " - " & intDedo
             DADOS.Dedo = intDedo
-            Resp = ORG.AlterarDigital(m_digitalID, DADOS)
+            Resp = digitais.AlterarDigital(m_digitalID, DADOS)
         End If
 
         Select Case Resp
@@ -534,8 +533,8 @@ Public Class frmFUNCIONARIO_DIGITAIS
 
     Private Sub CarregarDadosDigital()
 
-        Dim ORG As New FuncionariosDigitais
-        Dim Desc As New FuncionariosDigitais.DadosDigital
+        Dim digitais As New FuncionariosDigitais
+        Dim dados As New FuncionariosDigitais.DadosDigital
 
         If IsNothing(dgvGRADE.CurrentRow) Then
             Exit Sub
@@ -546,7 +545,7 @@ Public Class frmFUNCIONARIO_DIGITAIS
             ' Assigning the string to a Char keeps only its first character, the finger letter.
             m_dedo = .Cells("dedo_nome").Value.ToString
 
-            ORG.LocalizarDigital(.Cells("ID").Value, Desc)
+            digitais.LocalizarDigital(.Cells("ID").Value, dados)
 
             m_listaDigitais.Clear()
 

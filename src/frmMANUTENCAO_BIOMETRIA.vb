@@ -36,7 +36,7 @@ Public Class frmMANUTENCAO_BIOMETRIA
         If dgvDIGITAIS_EQUIPAMENTO.Rows.Count = 0 Then Exit Sub
 
         Dim retorno As New Comunicacao.RetornoComunicacao
-        Dim listaRelogios As New List(Of String)
+        Dim listaDocumentos As New List(Of String)
 
         lblINFO.Text = "Apagando biometrias"
         HabilitarBotoes(False)
@@ -45,13 +45,13 @@ Public Class frmMANUTENCAO_BIOMETRIA
         ' With no rows selected, nothing is sent and retorno stays the instance built above.
         If dgvDIGITAIS_EQUIPAMENTO.SelectedRows.Count <> 0 Then
             For Each row As DataGridViewRow In dgvDIGITAIS_EQUIPAMENTO.SelectedRows
-                listaRelogios.Add(row.Cells("documento").Value.ToString)
+                listaDocumentos.Add(row.Cells("documento").Value.ToString)
             Next
 
             Dim ar As IAsyncResult
             Dim delegateObj As DelegateComunicacao
 
-            delegateObj = New DelegateComunicacao(Sub() retorno = m_comunicacao.ApagarDigitais(listaRelogios))
+            delegateObj = New DelegateComunicacao(Sub() retorno = m_comunicacao.ApagarDigitais(listaDocumentos))
             ' EndInvoke in the completion callback finishes the asynchronous delegate call. The UI
             ' thread never blocks on it.
             ar = delegateObj.BeginInvoke(Sub(resultado) delegateObj.EndInvoke(resultado), Nothing)
@@ -81,9 +81,8 @@ Public Class frmMANUTENCAO_BIOMETRIA
         If dgvDIGITAIS_EQUIPAMENTO.Rows.Count = 0 Then Exit Sub
 
         Dim retorno As New Comunicacao.RetornoComunicacao
-        Dim listaRelogios As New List(Of String)
+        Dim listaDocumentos As New List(Of String)
 
-        Dim numDigitais = String.Empty
         Dim listaFuncionariosNaoCadastrados = New List(Of String)
 
         m_comunicacao = New Comunicacao(_numeroEquipamento)
@@ -98,7 +97,7 @@ Public Class frmMANUTENCAO_BIOMETRIA
                 Dim documento = row.Cells("documento").Value.ToString
                 'Verifica se o funcionário está cadastrado
                 If m_funcionariosDigitais.VerificarDocumento(documento) Then
-                    listaRelogios.Add(documento)
+                    listaDocumentos.Add(documento)
                 Else
                     listaFuncionariosNaoCadastrados.Add(documento)
                 End If
@@ -107,7 +106,7 @@ Public Class frmMANUTENCAO_BIOMETRIA
             Dim ar As IAsyncResult
             Dim delegateObj As DelegateComunicacao
 
-            delegateObj = New DelegateComunicacao(Sub() retorno = m_comunicacao.ReceberDigitais(listaRelogios))
+            delegateObj = New DelegateComunicacao(Sub() retorno = m_comunicacao.ReceberDigitais(listaDocumentos))
             ' This still runs when every selected document was unregistered, with an empty list.
             ar = delegateObj.BeginInvoke(Sub(resultado) delegateObj.EndInvoke(resultado), Nothing)
             While Not ar.IsCompleted
@@ -396,7 +395,7 @@ Public Class frmMANUTENCAO_BIOMETRIA
 
             For i As Integer = 0 To dgvDIGITAIS_SISTEMA.Rows.Count - 1
                 If dgvDIGITAIS_SISTEMA.Rows(i).Cells(1).Value.ToString = codigoFunc Then
-                    dgvDIGITAIS_SISTEMA.Rows(dgvDIGITAIS_SISTEMA.Rows(i).Index).Selected = True
+                    dgvDIGITAIS_SISTEMA.Rows(i).Selected = True
                 End If
             Next
         End If

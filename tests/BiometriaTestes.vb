@@ -108,21 +108,21 @@ Public Class BiometriaTestes
 
     <Fact>
     Public Sub ResultadosDaGravacaoQueNaoSaoSucesso()
-        Dim org As New FuncionariosDigitais
+        Dim digitais As New FuncionariosDigitais
         Dim dados As New FuncionariosDigitais.DadosDigital With {.FuncionarioID = 1, .Dedo = 1, .Template = Template(1), .TemplateCodigo = PIS & " - 1"}
-        Assert.Equal(FuncionariosDigitais.ResultadoGravacaoDigital.Sucesso, org.IncluirDigital(dados))
-        Assert.Equal(FuncionariosDigitais.ResultadoGravacaoDigital.DigitalJaExiste, org.IncluirDigital(dados))
-        Assert.Equal(FuncionariosDigitais.ResultadoGravacaoDigital.RegistroNaoEncontrado, org.AlterarDigital(99, dados))
+        Assert.Equal(FuncionariosDigitais.ResultadoGravacaoDigital.Sucesso, digitais.IncluirDigital(dados))
+        Assert.Equal(FuncionariosDigitais.ResultadoGravacaoDigital.DigitalJaExiste, digitais.IncluirDigital(dados))
+        Assert.Equal(FuncionariosDigitais.ResultadoGravacaoDigital.RegistroNaoEncontrado, digitais.AlterarDigital(99, dados))
         dados.TemplateCodigo = "1'; DROP TABLE x"
-        Assert.Equal(FuncionariosDigitais.ResultadoGravacaoDigital.TemplateCodigoCaracsInvalidos, org.IncluirDigital(dados))
+        Assert.Equal(FuncionariosDigitais.ResultadoGravacaoDigital.TemplateCodigoCaracsInvalidos, digitais.IncluirDigital(dados))
 
         Dim id = CInt(Sql("SELECT id FROM funcionarios_digitais").Rows(0)(0))
         dados.TemplateCodigo = PIS & " - 3"
         dados.Dedo = 3
-        Assert.Equal(FuncionariosDigitais.ResultadoGravacaoDigital.Sucesso, org.AlterarDigital(id, dados))
-        Assert.Equal(3, org.RetornarUltimaDigital(1))
+        Assert.Equal(FuncionariosDigitais.ResultadoGravacaoDigital.Sucesso, digitais.AlterarDigital(id, dados))
+        Assert.Equal(3, digitais.RetornarUltimaDigital(1))
         Dim lido As FuncionariosDigitais.DadosDigital = Nothing
-        org.LocalizarDigital(id, lido)
+        digitais.LocalizarDigital(id, lido)
         Assert.Equal(PIS & " - 3", lido.TemplateCodigo)
     End Sub
 
