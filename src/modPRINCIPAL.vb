@@ -415,7 +415,7 @@ Module modPRINCIPAL
     Public Function HoraMinutos(ByVal Minutos As Integer) As String
         Dim x As New StringBuilder
         Dim m As Integer
-        m = Int(Minutos \ 60)
+        m = Minutos \ 60
         x.Append(m.ToString("00"))
         x.Append(":")
         m = Minutos - (m * 60)
