@@ -740,26 +740,26 @@ Public Class Comunicacao
         'declara as variaveis
         Dim registro As String = ""
         Dim nsr As String = ""
-        Dim dataagora As String = ""
+        Dim dataHora As String = ""
         Dim pis As String = ""
-        Dim aqtdregs As Integer = 0
-        Dim nsrequip As Integer = 0
+        Dim quantidadeRegistros As Integer = 0
+        Dim nsrEquipamento As Integer = 0
         Dim nsrAtual As Integer = Configuracao.NSR
-        Dim tmpnsr As String = String.Empty
+        Dim ultimoNsrLido As String = String.Empty
         Try
 
             'zera variaveis
             m_cancelar = False
 
-            retorno = RetornaUltimoNSREquipamento(nsrequip)
+            retorno = RetornaUltimoNSREquipamento(nsrEquipamento)
             If retorno.Erro Then Return retorno
 
             retorno = Conectar()
             If retorno.Erro Then Return retorno
 
             'Caso já tenha lido os NSRs
-            If nsrAtual >= nsrequip Then
-                Configuracao.NSR = nsrequip
+            If nsrAtual >= nsrEquipamento Then
+                Configuracao.NSR = nsrEquipamento
                 m_bancoDados.SalvarConfiguracao(_numeroEquipamento, Configuracao)
                 retorno.Erro = True
                 retorno.MsgErro = "Não há registros a receber"
@@ -790,26 +790,26 @@ Public Class Comunicacao
 
                     If tipo = "3" Then
                         nsr = registro.Substring(0, 9)
-                        dataagora = registro.Substring(10, 12)
+                        dataHora = registro.Substring(10, 12)
                         pis = registro.Substring(22, 12)
                         writer.Write(nsr)
                         writer.Write(tipo)
-                        writer.Write(dataagora)
+                        writer.Write(dataHora)
                         writer.WriteLine(pis)
                     End If
 
-                    ' Every record type advances tmpnsr, so the saved NSR moves past non-punch
-                    ' records as well.
-                    tmpnsr = registro.Substring(0, 9)
-                    aqtdregs = aqtdregs + 1
+                    ' Every record type advances ultimoNsrLido, so the saved NSR moves past
+                    ' non-punch records as well.
+                    ultimoNsrLido = registro.Substring(0, 9)
+                    quantidadeRegistros = quantidadeRegistros + 1
 
                 End While
 
             End Using
 
-            If aqtdregs > 0 Then
+            If quantidadeRegistros > 0 Then
                 ' For example, "000001234" is saved as 1234.
-                Configuracao.NSR = Convert.ToInt32(TiraZerosEsquerda(tmpnsr)) ' Salva o último NSR lido
+                Configuracao.NSR = Convert.ToInt32(TiraZerosEsquerda(ultimoNsrLido)) ' Salva o último NSR lido
                 m_bancoDados.SalvarConfiguracao(_numeroEquipamento, Configuracao)
             End If
 
